@@ -36,7 +36,7 @@ Public NotInheritable Class MainPage
         Dim doc As XElement = XElement.Load("photo_etc.xml")
         Dim list = New List(Of ImageInfo)
         'データ作成
-        For Each item In doc.Descendants("情報").Select(Function(d) d)
+        For Each item In doc.Descendants("情報")
             list.Add(New ImageInfo() With {
                 .画像名 = "ms-appx:///Image/" & item.Element("画像名").Value,
                 .説明 = item.Element("説明")
